@@ -61,6 +61,7 @@ Partial Public Class ctrlLCSAnalyzer
     Private mCaptionFont As New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
     Private mShowCaption As Boolean = True
     Private mCaptionRegin As Integer = 20
+    Private mCaptionRegionSet As Integer = 20
     ''' <summary>
     ''' Takes the control's font at construction; later assignments to Font do not reach it.
     ''' </summary>
@@ -75,10 +76,10 @@ Partial Public Class ctrlLCSAnalyzer
 
     Public Property _pCaptionRegion() As Integer
         Get
-            Return mCaptionRegin
+            Return mCaptionRegionSet
         End Get
         Set(ByVal value As Integer)
-            mCaptionRegin = value
+            mCaptionRegionSet = value
         End Set
     End Property
 
@@ -627,9 +628,9 @@ Partial Public Class ctrlLCSAnalyzer
         tg.Clear(Color.White)
         Dim tMax As Single = GetMaxValue()
 
-        ' An empty first caption line writes 0 into the caption region itself, so the band
-        ' stays 0 even after a caption is set again.
-        If _pCaptionLine = "" Then _pCaptionRegion = 0
+        ' An empty first caption line draws no caption band; the set region comes back with a
+        ' caption.
+        mCaptionRegin = If(_pCaptionLine = "", 0, _pCaptionRegion)
         Dim tLength As Integer = Min(Me.ClientSize.Width, Me.ClientSize.Height)
 
         If mShowCaption Then
@@ -919,7 +920,7 @@ Partial Public Class ctrlLCSAnalyzer
             tAngle = 90 - tvec.Angle_deg(New MathLib.struVector(1, 0, 0))
             If tAngle > 80 Then
                 vMouseMoveString = Format(_pValue_FVH, "FVH:(0.0%) @ ") & tAngle.ToString("0.##°")
-            ElseIf tAngle > 50 Then
+            ElseIf tAngle > 60 Then
                 vMouseMoveString = Format(_pValue_FH, "FH:(0.0%) @ ") & tAngle.ToString("0.##°")
             ElseIf tAngle > 30 Then
                 vMouseMoveString = Format(_pValue_FM, "FM:(0.0%) @ ") & tAngle.ToString("0.##°")
@@ -930,7 +931,7 @@ Partial Public Class ctrlLCSAnalyzer
             tAngle = -90 + tvec.Angle_deg(New MathLib.struVector(-1, 0, 0))
             If tAngle < -80 Then
                 vMouseMoveString = Format(_pValue_BVH, "BVH:(0.0%) @ ") & tAngle.ToString("0.##°")
-            ElseIf tAngle < -50 Then
+            ElseIf tAngle < -60 Then
                 vMouseMoveString = Format(_pValue_BH, "BH:(0.0%) @ ") & tAngle.ToString("0.##°")
             ElseIf tAngle < -30 Then
                 vMouseMoveString = Format(_pValue_BM, "BM:(0.0%) @ ") & tAngle.ToString("0.##°")
