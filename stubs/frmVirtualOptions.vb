@@ -57,7 +57,6 @@ Namespace ctrlVirtualCtrl_Candela
             mpnlHelper.Visible = tVisible
             If tVisible Then
                 OpenHelper()
-                vHelperCtrl.DoDisplayRefresh()
             Else
                 CloseHelper()
             End If
@@ -65,6 +64,8 @@ Namespace ctrlVirtualCtrl_Candela
 
         Private Sub mbtnHelper_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mbtnHelper.Click
             ShowHelper(Not vHelperCtrlVisible)
+            ' Edits made while the preview was hidden were not drawn.
+            If vHelperCtrlVisible Then vHelperCtrl.DoDisplayRefresh()
         End Sub
 
         ''' <summary>

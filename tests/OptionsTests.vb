@@ -33,7 +33,7 @@ Public Class OptionsTests
         Assert.Equal("New caption", tView._pCaptionLine)
         Assert.Equal(Color.Yellow, tView._pColor_F)
         Assert.Equal(0.3F, tView._pTrappedRatio)
-        Assert.Equal(0.7, tView._pValue_UH + tView._pValue_UL + tView._pValue_FVH + tView._pValue_FH + tView._pValue_FM + tView._pValue_FL + tView._pValue_BL + tView._pValue_BM + tView._pValue_BH + tView._pValue_BVH, 3)
+        Assert.Equal(0.7, ShareSum(tView), 3)
         Assert.Equal("(BUG RATING = B2-U1-G1)", tView._pBugRatingInfo)
     End Sub
 

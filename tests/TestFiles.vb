@@ -44,4 +44,11 @@ Public Module TestFiles
         tView.vTPOutput = cTPOutput.Load(tFile)
         Return tView
     End Function
+
+    ''' <summary>
+    ''' The ten zones' shares: the light that leaves the luminaire.
+    ''' </summary>
+    Public Function ShareSum(ByVal tView As ctrlLCSAnalyzer) As Single
+        Return tView._pValue_UH + tView._pValue_UL + tView._pValue_FVH + tView._pValue_FH + tView._pValue_FM + tView._pValue_FL + tView._pValue_BL + tView._pValue_BM + tView._pValue_BH + tView._pValue_BVH
+    End Function
 End Module

@@ -10,8 +10,7 @@ Public Class ZoneAnalysisTests
         ' A zone's share is its part of the sphere times the light that leaves: UH holds 0.413.
         Assert.Equal(0.2596F, tView._pValue_UH)
         Assert.Equal(0.0273F, tView._pValue_BVH)
-        Dim tShares As Single = tView._pValue_UH + tView._pValue_UL + tView._pValue_FVH + tView._pValue_FH + tView._pValue_FM + tView._pValue_FL + tView._pValue_BL + tView._pValue_BM + tView._pValue_BH + tView._pValue_BVH
-        Assert.Equal(1 - tView._pTrappedRatio, tShares, 3)
+        Assert.Equal(1 - tView._pTrappedRatio, ShareSum(tView), 3)
         ' UH 519 lm passes 500, FVH and BVH 55 lm pass 10, BH 103 lm stays under 110.
         Assert.Equal({"B0", "U4", "G1"}, {tView._pBacklightRating, tView._pUplightRating, tView._pGlareRating})
     End Sub
