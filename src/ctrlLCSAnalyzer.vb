@@ -624,6 +624,7 @@ Partial Public Class ctrlLCSAnalyzer
     Private Sub DrawLCSBmp(ByRef tBMP As Bitmap)
         tBMP = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
         Dim tg As Graphics = Graphics.FromImage(tBMP)
+        Try
 
         tg.Clear(Color.White)
         Dim tMax As Single = GetMaxValue()
@@ -739,8 +740,10 @@ Partial Public Class ctrlLCSAnalyzer
             tg.DrawString(mCaptionLine2, mCaptionFont, Brushes.Black, CInt(0.5 * Me.ClientSize.Width - 0.5 * tint), CInt(0.5 * mCaptionRegin / 100 * (Me.ClientSize.Height - mBottomBlankHeight)))
 
         End If
+        Finally
         tg.Dispose()
         tg = Nothing
+        End Try
 
         Exit Sub
     End Sub
@@ -808,6 +811,8 @@ Partial Public Class ctrlLCSAnalyzer
             tPathGB.SurroundColors = tColor
 
             grp.FillPie(tPathGB, CenterX - tRadius, CenterY - tRadius, 2 * tRadius, 2 * tRadius, StarDeg, WidthDeg)
+            tPathGB.Dispose()
+            tPath.Dispose()
         End If
     End Sub
     Private Sub PrintTag(ByVal grp As Graphics, ByVal Deg As Integer, ByVal Rd As Integer, ByVal aString As String)
@@ -822,6 +827,7 @@ Partial Public Class ctrlLCSAnalyzer
 
         Dim tBrush As Brush = New SolidBrush(mTagColor)
         grp.DrawString(aString, mTagFont, tBrush, CInt(CenterX + Rd * Cos(Deg * D2R) - tStrWidth / 2), CInt(CenterY - Rd * Sin(Deg * D2R) - tStrHeight / 2))
+        tBrush.Dispose()
 
 
     End Sub
@@ -975,7 +981,10 @@ Partial Public Class ctrlLCSAnalyzer
             PrintText(vText2Show)
 
         Catch ex As Exception
-
+            ' A chart that can't be drawn, such as one with no light in any zone, is not shown,
+            ' and the text tells why.
+            vBitmap2Show = Nothing
+            vText2Show.Text = ex.Message
         End Try
     End Sub
 

@@ -60,9 +60,9 @@ Public Class frmOptions_LCS
         vHelperCtrl._pLuminiareType = enumLCS.GetGlareRating(cbLuminaireType.SelectedItem)
         vHelperCtrl._pBUGRatingDoc = enumLCS.GetBUGRating(cbBugRatingDoc.SelectedItem)
 
-        ' Both bounds are strict, so a typed 0 or 1 is not stored and the ratio keeps its previous
-        ' value.
-        If _CDbl(tbTrappedL.Text) < 1 And _CDbl(tbTrappedL.Text) > 0 Then
+        ' 0 is stored, but 1 is not: with no light leaving, the zones have no share to draw, so
+        ' the ratio keeps its previous value.
+        If _CDbl(tbTrappedL.Text) < 1 And _CDbl(tbTrappedL.Text) >= 0 Then
             vHelperCtrl._pTrappedRatio = _CSng(tbTrappedL.Text)
         End If
 

@@ -35,6 +35,13 @@ Public Class OptionsTests
         Assert.Equal(0.3F, tView._pTrappedRatio)
         Assert.Equal(0.7, ShareSum(tView), 3)
         Assert.Equal("(BUG RATING = B2-U1-G1)", tView._pBugRatingInfo)
+
+        ' No trapped light at all is stored too: the zones then share all the light.
+        tForm = OpenOptions(tView)
+        Find(Of TextBox)(tForm, "tbTrappedL").Text = "0"
+        Find(Of Button)(tForm, "btnApply").PerformClick()
+        Assert.Equal(0F, tView._pTrappedRatio)
+        Assert.Equal(1, ShareSum(tView), 3)
     End Sub
 
     <Fact>

@@ -30,6 +30,11 @@ Public Class ViewTests
             tView.Refresh()
             Assert.Equal(New Size(700, 640), tView.vBitmap2Show.Size)
         End Using
+
+        ' A file with no light can't be drawn: no chart is shown, and the text says why.
+        Dim tDark As ctrlLCSAnalyzer = LoadView(MakeIES(1000, Thetas, {0}, New Integer(18) {}))
+        Assert.Null(tDark.vBitmap2Show)
+        Assert.NotEmpty(tDark.vText2Show.Text)
     End Sub
 
     <Fact>
