@@ -321,66 +321,66 @@ Partial Public Class ctrlLCSAnalyzer
     ''' threshold does not pass it. The tables must stay ascending for this count to hold.
     ''' </summary>
     Private Function GetRating11(ByVal aType As enumLCS.RatingType, ByVal TypeForGlareRating As enumLCS.GlareRatingType) As String
-        Dim iBackRating() As Integer = {110, 500, 1000, 2500, 5000}
-        Dim oBackRating() As Integer = {220, 1000, 2500, 5000, 8500}
-        Dim mBackRating() As Integer = {110, 500, 1000, 2500, 5000}
+        Dim tBacklight_BH() As Integer = {110, 500, 1000, 2500, 5000}
+        Dim tBacklight_BM() As Integer = {220, 1000, 2500, 5000, 8500}
+        Dim tBacklight_BL() As Integer = {110, 500, 1000, 2500, 5000}
 
-        Dim tempUplightRating() As Integer = {0, 10, 100, 500, 1000}
-        Dim tempUplightRating2() As Integer = {0, 10, 100, 500, 1000}
+        Dim tUplight_UH() As Integer = {0, 10, 100, 500, 1000}
+        Dim tUplight_UL() As Integer = {0, 10, 100, 500, 1000}
 
-        Dim ifGlare() As Integer = {10, 100, 225, 500, 750}
-        Dim mfGlare() As Integer = {10, 100, 225, 500, 750}
+        Dim tGlare_FVH() As Integer = {10, 100, 225, 500, 750}
+        Dim tGlare_BVH() As Integer = {10, 100, 225, 500, 750}
 
-        Dim oGlareSymmetric() As Integer = {660, 1800, 5000, 7500, 12000}
-        Dim mGlareAsym() As Integer = {110, 500, 1000, 2500, 5000}
-        Dim mGlareSymmetric() As Integer = {660, 1800, 5000, 7500, 12000}
+        Dim tGlare_FH() As Integer = {660, 1800, 5000, 7500, 12000}
+        Dim tGlare_BH_Asymmetric() As Integer = {110, 500, 1000, 2500, 5000}
+        Dim tGlare_BH_Symmetric() As Integer = {660, 1800, 5000, 7500, 12000}
 
         Dim tRating As Integer = 0
         Select Case aType
             Case enumLCS.RatingType.Backlight
-                For i As Integer = 0 To iBackRating.Length - 1
-                    If mInteValue_BH > iBackRating(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tBacklight_BH.Length - 1
+                    If mInteValue_BH > tBacklight_BH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To oBackRating.Length - 1
-                    If mInteValue_BM > oBackRating(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tBacklight_BM.Length - 1
+                    If mInteValue_BM > tBacklight_BM(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To mBackRating.Length - 1
-                    If mInteValue_BL > mBackRating(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tBacklight_BL.Length - 1
+                    If mInteValue_BL > tBacklight_BL(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
                 Return "B" & tRating.ToString()
             Case enumLCS.RatingType.Uplight
-                For i As Integer = 0 To tempUplightRating.Length - 1
+                For i As Integer = 0 To tUplight_UH.Length - 1
                     ' The first uplight threshold is 0, so any positive UH or UL gives at
                     ' least U1.
-                    If mInteValue_UH > tempUplightRating(i) AndAlso i + 1 > tRating Then
+                    If mInteValue_UH > tUplight_UH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To tempUplightRating2.Length - 1
-                    If mInteValue_UL > tempUplightRating2(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tUplight_UL.Length - 1
+                    If mInteValue_UL > tUplight_UL(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
                 Return "U" & tRating.ToString()
             Case enumLCS.RatingType.Glare
-                For i As Integer = 0 To ifGlare.Length - 1
-                    If mInteValue_FVH > ifGlare(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tGlare_FVH.Length - 1
+                    If mInteValue_FVH > tGlare_FVH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To mfGlare.Length - 1
-                    If mInteValue_BVH > mfGlare(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tGlare_BVH.Length - 1
+                    If mInteValue_BVH > tGlare_BVH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To oGlareSymmetric.Length - 1
-                    If mInteValue_FH > oGlareSymmetric(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tGlare_FH.Length - 1
+                    If mInteValue_FH > tGlare_FH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
@@ -389,14 +389,14 @@ Partial Public Class ctrlLCSAnalyzer
                 ' glare rating.
                 Select Case TypeForGlareRating
                     Case enumLCS.GlareRatingType.Asymmetric_Type_I_II_III_IV
-                        For i As Integer = 0 To mGlareAsym.Length - 1
-                            If mInteValue_BH > mGlareAsym(i) AndAlso i + 1 > tRating Then
+                        For i As Integer = 0 To tGlare_BH_Asymmetric.Length - 1
+                            If mInteValue_BH > tGlare_BH_Asymmetric(i) AndAlso i + 1 > tRating Then
                                 tRating = i + 1
                             End If
                         Next
                     Case enumLCS.GlareRatingType.QSymmteric_Type_V_Vs
-                        For i As Integer = 0 To mGlareSymmetric.Length - 1
-                            If mInteValue_BH > mGlareSymmetric(i) AndAlso i + 1 > tRating Then
+                        For i As Integer = 0 To tGlare_BH_Symmetric.Length - 1
+                            If mInteValue_BH > tGlare_BH_Symmetric(i) AndAlso i + 1 > tRating Then
                                 tRating = i + 1
                             End If
                         Next
@@ -412,91 +412,91 @@ Partial Public Class ctrlLCSAnalyzer
     ''' differ.
     ''' </summary>
     Private Function GetRating(ByVal aType As enumLCS.RatingType, ByVal TypeForGlareRating As enumLCS.GlareRatingType) As String
-        Dim iBackRating() As Integer = {110, 500, 1000, 2500, 5000}
-        Dim oBackRating() As Integer = {220, 1000, 2500, 5000, 8500}
-        Dim mBackRating() As Integer = {110, 500, 1000, 2500, 5000}
+        Dim tBacklight_BH() As Integer = {110, 500, 1000, 2500, 5000}
+        Dim tBacklight_BM() As Integer = {220, 1000, 2500, 5000, 8500}
+        Dim tBacklight_BL() As Integer = {110, 500, 1000, 2500, 5000}
 
-        Dim tempUplightRating() As Integer = {0, 10, 100, 500, 1000}
-        Dim tempUplightRating2() As Integer = {0, 10, 100, 500, 1000}
-        Dim tempUplightBFVH() As Integer = {10, 75, 150}
-        Dim tempUplightFFVH() As Integer = {10, 75, 150}
+        Dim tUplight_UH() As Integer = {0, 10, 100, 500, 1000}
+        Dim tUplight_UL() As Integer = {0, 10, 100, 500, 1000}
+        Dim tUplight_FVH() As Integer = {10, 75, 150}
+        Dim tUplight_BVH() As Integer = {10, 75, 150}
 
-        Dim ifGlare() As Integer = {10, 250, 375, 500, 750}
-        Dim mfGlare() As Integer = {10, 250, 375, 500, 750}
+        Dim tGlare_FVH() As Integer = {10, 250, 375, 500, 750}
+        Dim tGlare_BVH() As Integer = {10, 250, 375, 500, 750}
 
-        Dim oGlareSymmetric() As Integer = {660, 1800, 5000, 7500, 12000}
-        Dim mGlareAsym() As Integer = {110, 500, 1000, 2500, 5000}
-        Dim mGlareSymmetric() As Integer = {660, 1800, 5000, 7500, 12000}
+        Dim tGlare_FH() As Integer = {660, 1800, 5000, 7500, 12000}
+        Dim tGlare_BH_Asymmetric() As Integer = {110, 500, 1000, 2500, 5000}
+        Dim tGlare_BH_Symmetric() As Integer = {660, 1800, 5000, 7500, 12000}
 
         Dim tRating As Integer = 0
         Select Case aType
             Case enumLCS.RatingType.Backlight
-                For i As Integer = 0 To iBackRating.Length - 1
-                    If mInteValue_BH > iBackRating(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tBacklight_BH.Length - 1
+                    If mInteValue_BH > tBacklight_BH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To oBackRating.Length - 1
-                    If mInteValue_BM > oBackRating(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tBacklight_BM.Length - 1
+                    If mInteValue_BM > tBacklight_BM(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To mBackRating.Length - 1
-                    If mInteValue_BL > mBackRating(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tBacklight_BL.Length - 1
+                    If mInteValue_BL > tBacklight_BL(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
                 Return "B" & tRating.ToString()
             Case enumLCS.RatingType.Uplight
-                For i As Integer = 0 To tempUplightRating.Length - 1
-                    If mInteValue_UH > tempUplightRating(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tUplight_UH.Length - 1
+                    If mInteValue_UH > tUplight_UH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To tempUplightRating2.Length - 1
-                    If mInteValue_UL > tempUplightRating2(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tUplight_UL.Length - 1
+                    If mInteValue_UL > tUplight_UL(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
                 ' FVH and BVH can raise the uplight rating to at most 3 here.
-                For i As Integer = 0 To tempUplightBFVH.Length - 1
-                    If mInteValue_FVH > tempUplightBFVH(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tUplight_FVH.Length - 1
+                    If mInteValue_FVH > tUplight_FVH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To tempUplightFFVH.Length - 1
-                    If mInteValue_BVH > tempUplightFFVH(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tUplight_BVH.Length - 1
+                    If mInteValue_BVH > tUplight_BVH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
 
                 Return "U" & tRating.ToString()
             Case enumLCS.RatingType.Glare
-                For i As Integer = 0 To ifGlare.Length - 1
-                    If mInteValue_FVH > ifGlare(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tGlare_FVH.Length - 1
+                    If mInteValue_FVH > tGlare_FVH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To mfGlare.Length - 1
-                    If mInteValue_BVH > mfGlare(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tGlare_BVH.Length - 1
+                    If mInteValue_BVH > tGlare_BVH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
-                For i As Integer = 0 To oGlareSymmetric.Length - 1
-                    If mInteValue_FH > oGlareSymmetric(i) AndAlso i + 1 > tRating Then
+                For i As Integer = 0 To tGlare_FH.Length - 1
+                    If mInteValue_FH > tGlare_FH(i) AndAlso i + 1 > tRating Then
                         tRating = i + 1
                     End If
                 Next
                 Select Case TypeForGlareRating
                     Case enumLCS.GlareRatingType.Asymmetric_Type_I_II_III_IV
-                        For i As Integer = 0 To mGlareAsym.Length - 1
-                            If mInteValue_BH > mGlareAsym(i) AndAlso i + 1 > tRating Then
+                        For i As Integer = 0 To tGlare_BH_Asymmetric.Length - 1
+                            If mInteValue_BH > tGlare_BH_Asymmetric(i) AndAlso i + 1 > tRating Then
                                 tRating = i + 1
                             End If
                         Next
                     Case enumLCS.GlareRatingType.QSymmteric_Type_V_Vs
-                        For i As Integer = 0 To mGlareSymmetric.Length - 1
-                            If mInteValue_BH > mGlareSymmetric(i) AndAlso i + 1 > tRating Then
+                        For i As Integer = 0 To tGlare_BH_Symmetric.Length - 1
+                            If mInteValue_BH > tGlare_BH_Symmetric(i) AndAlso i + 1 > tRating Then
                                 tRating = i + 1
                             End If
                         Next
