@@ -645,54 +645,54 @@ Partial Public Class ctrlLCSAnalyzer
         ' proportion to the largest zone, which reaches the full radius. Example: radius 196
         ' with trapped 0.25 gives 49, and a zone of 0.1 against a maximum of 0.4 gets 49 + 37
         ' = 86.
-        Dim mWhiteRd As Integer = CInt(Max(0, mTrappedRatio) * tMaxRd)
+        Dim tWhiteRd As Integer = CInt(Max(0, mTrappedRatio) * tMaxRd)
 
-        Dim tAvailableRd As Double = tMaxRd - mWhiteRd
+        Dim tAvailableRd As Double = tMaxRd - tWhiteRd
         'Draw Luminaire
         Dim aColorRd As Integer
         '========================================
         'Draw Front LCS Region
         '======================================
         'Draw FVH
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_FVH / tMax)
-        DrawPie(tg, 0, 10, mColor_F, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_FVH / tMax)
+        DrawPie(tg, 0, 10, mColor_F, aColorRd, tWhiteRd)
         'Draw FH
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_FH / tMax)
-        DrawPie(tg, 10, 20, mColor_F, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_FH / tMax)
+        DrawPie(tg, 10, 20, mColor_F, aColorRd, tWhiteRd)
         'Draw FM
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_FM / tMax)
-        DrawPie(tg, 30, 30, mColor_F, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_FM / tMax)
+        DrawPie(tg, 30, 30, mColor_F, aColorRd, tWhiteRd)
         'Draw FL
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_FL / tMax)
-        DrawPie(tg, 60, 30, mColor_F, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_FL / tMax)
+        DrawPie(tg, 60, 30, mColor_F, aColorRd, tWhiteRd)
         '=================================
         'Draw back LCS region
         '=========================
         'Draw BL
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_BL / tMax)
-        DrawPie(tg, 90, 30, mColor_B, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_BL / tMax)
+        DrawPie(tg, 90, 30, mColor_B, aColorRd, tWhiteRd)
         'Draw BM
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_BM / tMax)
-        DrawPie(tg, 120, 30, mColor_B, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_BM / tMax)
+        DrawPie(tg, 120, 30, mColor_B, aColorRd, tWhiteRd)
         'Draw BH
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_BH / tMax)
-        DrawPie(tg, 150, 20, mColor_B, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_BH / tMax)
+        DrawPie(tg, 150, 20, mColor_B, aColorRd, tWhiteRd)
         'Draw BVH
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_BVH / tMax)
-        DrawPie(tg, 170, 10, mColor_B, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_BVH / tMax)
+        DrawPie(tg, 170, 10, mColor_B, aColorRd, tWhiteRd)
         '===================================================
         'Draw UL
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_UL / tMax)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_UL / tMax)
         ' UL is drawn twice, as one 10° slice on each side just above horizontal, both with
         ' the full UL fraction.
-        DrawPie(tg, 180, 10, mColor_U, aColorRd, mWhiteRd)
+        DrawPie(tg, 180, 10, mColor_U, aColorRd, tWhiteRd)
         'Draw UH
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_UH / tMax)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_UH / tMax)
         ' (345 - 185) is 160°, which fills 190° to 350° between the two UL slices.
-        DrawPie(tg, 190, (345 - 185), mColor_U, aColorRd, mWhiteRd)
+        DrawPie(tg, 190, (345 - 185), mColor_U, aColorRd, tWhiteRd)
         'Draw UL
-        aColorRd = mWhiteRd + CInt(tAvailableRd * mValue_UL / tMax)
-        DrawPie(tg, 350, 10, mColor_U, aColorRd, mWhiteRd)
+        aColorRd = tWhiteRd + CInt(tAvailableRd * mValue_UL / tMax)
+        DrawPie(tg, 350, 10, mColor_U, aColorRd, tWhiteRd)
         '===========================================
         'Draw lines
         DrawLine(tg, 0, CInt(tMaxRd))
@@ -727,17 +727,17 @@ Partial Public Class ctrlLCSAnalyzer
         ' Drawn after the pies and lines so the white disc covers their inner ends. "Trapped"
         ' sits just above the centre and the percentage just below it.
         If mTrappedRatio > 0 Then
-            tg.FillEllipse(Brushes.White, CInt(Me.ClientSize.Width / 2) - mWhiteRd, CenterY - mWhiteRd, 2 * mWhiteRd, 2 * mWhiteRd)
-            tg.DrawEllipse(Pens.Black, CInt(Me.ClientSize.Width / 2) - mWhiteRd, CenterY - mWhiteRd, 2 * mWhiteRd, 2 * mWhiteRd)
+            tg.FillEllipse(Brushes.White, CInt(Me.ClientSize.Width / 2) - tWhiteRd, CenterY - tWhiteRd, 2 * tWhiteRd, 2 * tWhiteRd)
+            tg.DrawEllipse(Pens.Black, CInt(Me.ClientSize.Width / 2) - tWhiteRd, CenterY - tWhiteRd, 2 * tWhiteRd, 2 * tWhiteRd)
             tg.DrawString("Trapped", mTagFont, Brushes.Black, CInt(Me.ClientSize.Width / 2) - CInt(tg.MeasureString("Trapped", mTagFont).Width / 2), CenterY - CInt(tg.MeasureString("Trapped", mTagFont).Height))
             tg.DrawString(Format(mTrappedRatio, " 0.0%"), mTagFont, Brushes.Black, CInt(Me.ClientSize.Width / 2) - CInt(tg.MeasureString(Format(mTrappedRatio, " 0.0%"), mTagFont).Width / 2), CenterY)
         End If
         If mShowCaption Then
-            Dim tint As Integer = CInt(tg.MeasureString(mCaptionLine1, mCaptionFont).Width)
-            tg.DrawString(mCaptionLine1, mCaptionFont, Brushes.Black, CInt(0.5 * Me.ClientSize.Width - 0.5 * tint), CInt(0.5 * mCaptionRegin / 100 * (Me.ClientSize.Height - mBottomBlankHeight) - mCaptionFont.Height))
+            Dim tCaptionWidth As Integer = CInt(tg.MeasureString(mCaptionLine1, mCaptionFont).Width)
+            tg.DrawString(mCaptionLine1, mCaptionFont, Brushes.Black, CInt(0.5 * Me.ClientSize.Width - 0.5 * tCaptionWidth), CInt(0.5 * mCaptionRegin / 100 * (Me.ClientSize.Height - mBottomBlankHeight) - mCaptionFont.Height))
             ResetCaptionLine2()
-            tint = CInt(tg.MeasureString(mCaptionLine2, mCaptionFont).Width)
-            tg.DrawString(mCaptionLine2, mCaptionFont, Brushes.Black, CInt(0.5 * Me.ClientSize.Width - 0.5 * tint), CInt(0.5 * mCaptionRegin / 100 * (Me.ClientSize.Height - mBottomBlankHeight)))
+            tCaptionWidth = CInt(tg.MeasureString(mCaptionLine2, mCaptionFont).Width)
+            tg.DrawString(mCaptionLine2, mCaptionFont, Brushes.Black, CInt(0.5 * Me.ClientSize.Width - 0.5 * tCaptionWidth), CInt(0.5 * mCaptionRegin / 100 * (Me.ClientSize.Height - mBottomBlankHeight)))
 
         End If
         Finally
@@ -879,8 +879,8 @@ Partial Public Class ctrlLCSAnalyzer
                 ' This TP type takes the same file-based ratio, using the first rated lumen
                 ' entry.
                 Case enumInputFileType.Type.vTP_Standard_2008
-                    Dim tIES As clsLDT = CType(vSrc, clsLDT)
-                    Dim tVal As Double = (vSrc.GetTotalFlux * tIES._pMultiplier) / (tIES._pRatedLumens(0) * tIES._pNumOfLamps)
+                    Dim tLDT As clsLDT = CType(vSrc, clsLDT)
+                    Dim tVal As Double = (vSrc.GetTotalFlux * tLDT._pMultiplier) / (tLDT._pRatedLumens(0) * tLDT._pNumOfLamps)
                     If tVal > 0 And tVal < 1 Then
                         _pTrappedRatio = CSng(1 - tVal)
                     End If
