@@ -744,8 +744,6 @@ Partial Public Class ctrlLCSAnalyzer
         tg.Dispose()
         tg = Nothing
         End Try
-
-        Exit Sub
     End Sub
 
     Private Function GetMaxValue() As Single
@@ -784,9 +782,7 @@ Partial Public Class ctrlLCSAnalyzer
 
         Dim tPath As GraphicsPath = Nothing
         Dim tPathGB As PathGradientBrush = Nothing
-        Dim tRadius As Integer = 0
         Dim tBlend As Drawing2D.Blend = Nothing
-        Dim tColor() As Color = Nothing
 
         ' A zone whose radius rounds to 0 draws nothing.
         If ColorRadius > 0 Then
@@ -795,8 +791,7 @@ Partial Public Class ctrlLCSAnalyzer
             'Draw Colored Area
             'define brush
             tPath = New GraphicsPath
-            tRadius = ColorRadius
-            tPath.AddEllipse(CenterX - tRadius, CenterY - tRadius, 2 * tRadius, 2 * tRadius)
+            tPath.AddEllipse(CenterX - ColorRadius, CenterY - ColorRadius, 2 * ColorRadius, 2 * ColorRadius)
             tPathGB = New PathGradientBrush(tPath)
             tPathGB.CenterColor = Color.White
             tBlend = New Drawing2D.Blend
@@ -804,13 +799,12 @@ Partial Public Class ctrlLCSAnalyzer
             ' falls at WhiteCircularRd from the centre. The colour fades to 90% white there
             ' and to full white at the centre. Example: radius 86 with a white radius of 49
             ' puts the stop at 37/86 ≈ 0.43.
-            tBlend.Positions = New Single() {0, CSng((tRadius - WhiteCircularRd) / tRadius), 1.0F}
+            tBlend.Positions = New Single() {0, CSng((ColorRadius - WhiteCircularRd) / ColorRadius), 1.0F}
             tBlend.Factors = New Single() {0.0F, 0.9F, 1.0F}
             tPathGB.Blend = tBlend
-            tColor = New Color() {aColor}
-            tPathGB.SurroundColors = tColor
+            tPathGB.SurroundColors = New Color() {aColor}
 
-            grp.FillPie(tPathGB, CenterX - tRadius, CenterY - tRadius, 2 * tRadius, 2 * tRadius, StarDeg, WidthDeg)
+            grp.FillPie(tPathGB, CenterX - ColorRadius, CenterY - ColorRadius, 2 * ColorRadius, 2 * ColorRadius, StarDeg, WidthDeg)
             tPathGB.Dispose()
             tPath.Dispose()
         End If
